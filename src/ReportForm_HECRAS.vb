@@ -30,7 +30,7 @@ Partial Public Class ReportForm_HECRAS
     Private Const nLastIndex As Integer = 2
 
     Private ctlProgressBar As CtrlProgressBar
-    Private ctlSavePath As CtrlSaveFile
+    Private ctlSavePath As CtrlSaveFileEx
 
     Public Shared ReadOnly Property Alignment(ByVal key As String) As CAlignmentPIs
         Get
@@ -186,7 +186,8 @@ Partial Public Class ReportForm_HECRAS
     End Sub
 
     Private Sub InitReportSettings()
-        ctlSavePath = New CtrlSaveFile(TextBox_SaveReport, Button_Save)
+        ctlSavePath = New CtrlSaveFileEx()
+        ctlSavePath.Initialize(TextBox_SaveReport, Button_Save)
         ' Defaults to a file in the user's temp folder, which is then overwritten on each run.
         ctlSavePath.SavePath = Environ("temp") & "\HEC-RAS.geo"
         ctlSavePath.SaveDialogDefaultExt = "geo"
@@ -253,7 +254,8 @@ Partial Public Class ReportForm_HECRAS
         End If
         Dim stream As CStream = m_Steams.Item(Combo_LineGroup.Text)
 
-        ' The group's parent alignment formats the stored stations, including station equations.
+        ' The group's parent alignment formats the stations of the reach's PIs, including station
+        ' equations.
         Dim alignment As AeccAlignment = stream.SampleLineGroup.Parent
 
         ListView_Reachs.Items.Clear()
@@ -261,8 +263,8 @@ Partial Public Class ReportForm_HECRAS
         For Each reachName As String In stream.m_Reaches.Keys
             Dim reach As CReachRegion = stream.m_Reaches.Item(reachName)
             Dim item As ListViewItem = ListView_Reachs.Items.Add(reachName)
-            item.SubItems.Add(alignment.GetStationStringWithEquations(reach.BeginPt))
-            item.SubItems.Add(alignment.GetStationStringWithEquations(reach.EndPt))
+            item.SubItems.Add(alignment.GetStationStringWithEquations(m_Alignments(alignment.Name).GetStationByNum(reach.BeginPt)))
+            item.SubItems.Add(alignment.GetStationStringWithEquations(m_Alignments(alignment.Name).GetStationByNum(reach.EndPt)))
         Next
     End Sub
 
