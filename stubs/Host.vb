@@ -69,8 +69,9 @@ Namespace Autodesk.AECC.Interop.Land
         Public ReadOnly Property Sites As New List(Of AeccSite)
 
         Friend Sub New(ByVal drawing As XmlElement)
+            Dim units As AeccDrawingUnitType = ParseEnum(Of AeccDrawingUnitType)("aecc", drawing.GetAttribute("Units"))
             With Settings.AlignmentSettings.AmbientSettings
-                .CoordinateSettings.Unit.Value = ParseEnum(Of AeccDrawingUnitType)("aecc", drawing.GetAttribute("Units"))
+                .CoordinateSettings.Unit.Value = units
                 .CoordinateSettings.Precision.Value = CInt(Val(drawing.GetAttribute("CoordinatePrecision")))
                 .CoordinateSettings.Rounding.Value = ParseEnum(Of AeccRoundingType)("aeccRounding", drawing.GetAttribute("CoordinateRounding"))
                 If drawing.HasAttribute("CoordinateSign") Then
@@ -80,7 +81,7 @@ Namespace Autodesk.AECC.Interop.Land
                 .StationSettings.Rounding.Value = ParseEnum(Of AeccRoundingType)("aeccRounding", drawing.GetAttribute("StationRounding"))
             End With
             With Settings.DrawingSettings.UnitZoneSettings
-                .DrawingUnits = ParseEnum(Of AeccDrawingUnitType)("aecc", drawing.GetAttribute("Units"))
+                .DrawingUnits = units
                 .CoordinateSystem.Projection = drawing.GetAttribute("Projection")
                 .CoordinateSystem.Datum = drawing.GetAttribute("Datum")
             End With

@@ -14,15 +14,20 @@ Public Class ReportFormTests
             Function(item) String.Join(" ", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToArray()
     End Function
 
-    Private Shared Function Report(ByVal drawing As String) As String
+    ''' <summary>
+    ''' Creates the report of reach R1 over every PI of the drawing's first alignment; afterCreate
+    ''' then works the dialog. Returns the report's path.
+    ''' </summary>
+    Private Shared Function Report(ByVal drawing As String, Optional ByVal afterCreate As Action(Of Form) = Nothing) As String
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".geo")
         RunReport(drawing,
             Sub(form)
                 AddReach(form, "R1", 0, 4)
                 Find(Of TextBox)(form, "TextBox_SaveReport").Text = path
                 Find(Of Button)(form, "Button_CreateReport").PerformClick()
+                If afterCreate IsNot Nothing Then afterCreate(form)
             End Sub)
-        Return File.ReadAllText(path)
+        Return path
     End Function
 
     <Fact>
@@ -100,12 +105,8 @@ Public Class ReportFormTests
 
     <Fact>
     Public Sub CreateWritesTheGeometryFileAndFillsTheProgressBar()
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".geo")
-        RunReport("Creek.xml",
+        Dim path As String = Report("Creek.xml",
             Sub(form)
-                AddReach(form, "R1", 0, 4)
-                Find(Of TextBox)(form, "TextBox_SaveReport").Text = path
-                Find(Of Button)(form, "Button_CreateReport").PerformClick()
                 Dim bar As ProgressBar = Find(Of ProgressBar)(form, "ProgressBar_Creating")
                 Assert.Equal(bar.Maximum, bar.Value)
                 Find(Of Button)(form, "Button_Done").PerformClick()
@@ -129,7 +130,7 @@ Public Class ReportFormTests
     Public Sub CoordinatesFollowTheDrawingsPrecisionAndRounding()
         Dim drawing As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
         File.WriteAllText(drawing, File.ReadAllText("Creek.xml").Replace("CoordinatePrecision=""3"" CoordinateRounding=""Normal""", "CoordinatePrecision=""1"" CoordinateRounding=""Truncate"""))
-        Assert.Contains("ENDPOINT: 100.0, 100.0, 97.6, 1.00", Report(drawing))
+        Assert.Contains("ENDPOINT: 100.0, 100.0, 97.6, 1.00", File.ReadAllText(Report(drawing)))
     End Sub
 
     <Fact>
