@@ -109,10 +109,10 @@ Public Class CtrlProfileListDesignView
                     item = New ListViewItem()
                     item.SubItems.Add(oProfile.Name)
                     item.SubItems.Add(oProfile.Description)
-                    ' Siteless rows show the alignment's full station range, formatted with
-                    ' station equations.
-                    item.SubItems.Add(oAlignment.GetStationStringWithEquations(oAlignment.StartingStation))
-                    item.SubItems.Add(oAlignment.GetStationStringWithEquations(oAlignment.EndingStation))
+                    ' Siteless rows show the profile's station range, formatted with station
+                    ' equations.
+                    item.SubItems.Add(oAlignment.GetStationStringWithEquations(oProfile.StartingStation))
+                    item.SubItems.Add(oAlignment.GetStationStringWithEquations(oProfile.EndingStation))
                     item.SubItems.Add(oProfile.Alignment.Name)
                     ' Only the first design row found starts checked.
                     item.Checked = bFirst

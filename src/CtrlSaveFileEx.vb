@@ -74,20 +74,21 @@ Public Class CtrlSaveFileEx
     End Property
     Private Sub OnSelectSaveFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonSelectFile_.Click
         ' Show Save File Dialog
-        Dim saveDialog As New SaveFileDialog()
-        With saveDialog
-            .DefaultExt = SaveDialogDefaultExt
-            .Title = SaveDialogTitle
-            .Filter = SaveDialogFilter
-            ' FilterIndex is 1-based, so this selects the first filter entry.
-            .FilterIndex = 1
-            .ValidateNames = True
-            ' The dialog opens on the current path, and the path changes only when the user
-            ' confirms with OK.
-            .FileName = SavePath
-            If (.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-                SavePath = saveDialog.FileName
-            End If
-        End With
+        Using saveDialog As New SaveFileDialog()
+            With saveDialog
+                .DefaultExt = SaveDialogDefaultExt
+                .Title = SaveDialogTitle
+                .Filter = SaveDialogFilter
+                ' FilterIndex is 1-based, so this selects the first filter entry.
+                .FilterIndex = 1
+                .ValidateNames = True
+                ' The dialog opens on the current path, and the path changes only when the user
+                ' confirms with OK.
+                .FileName = SavePath
+                If (.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+                    SavePath = saveDialog.FileName
+                End If
+            End With
+        End Using
     End Sub
 End Class

@@ -7,9 +7,10 @@ Friend Class DataStreamNetwork
 
 
     ''' <summary>
-    ''' Header is kept; only the three collections are replaced with empty ones.
+    ''' The header and the three collections are replaced with empty ones.
     ''' </summary>
     Public Sub Clear()
+        header = New DataHeader
         EndPoints = New Collection
         Reaches = New Collection
         CrossSections = New Collection

@@ -61,7 +61,7 @@ Friend Class HECRAS_ExtractData
     Public Shared Function ExtractData(ByVal oSteam As CStream, _
                                        ByVal ProgBar As System.Windows.Forms.ProgressBar) As Boolean
         ' A failing statement is skipped and execution continues, so a failed call leaves its
-        ' field empty; Return True is still reached.
+        ' field empty; the result is then False.
         On Error Resume Next
         m_oDataToReport.Clear()
 
@@ -81,11 +81,10 @@ Friend Class HECRAS_ExtractData
             sData(nNorthing) = FormatCoordSettings(dNorthing)
 
 
-            ' With no TIN sampled surface this is Nothing, the elevation statement fails and is
-            ' skipped, and that slot stays empty.
+            ' With no TIN sampled surface this is Nothing, and the elevation slot stays empty.
             Dim oSurface As AeccSurface = GetSampledSurface(oSteam.SampleLineGroup)
 
-            sData(nElevation) = FormatCoordSettings(oSurface.FindElevationAtXY(dEasting, dNorthing))
+            If oSurface IsNot Nothing Then sData(nElevation) = FormatCoordSettings(oSurface.FindElevationAtXY(dEasting, dNorthing))
             ' The "N" format adds group separators and two decimals; e.g. 3 becomes "3.00" under
             ' an English culture.
             sData(nID) = oIndex.ToString("N")
@@ -98,7 +97,7 @@ Friend Class HECRAS_ExtractData
 
         ' Must run after reaches and sections, because it reads their counts.
         GetHeaderData(oSteam)
-        Return True
+        Return Err.Number = 0
     End Function
 
     Private Shared Sub GetHeaderData(ByVal oSteam As CStream)
@@ -111,20 +110,23 @@ Friend Class HECRAS_ExtractData
                 .Units = My.Resources.LocalizedStrings.HECRAS_Txt_English
             Else : .Units = My.Resources.LocalizedStrings.HECRAS_Txt_Metric
             End If
+            ' With no TIN sampled surface, the surface's name and type stay empty.
             Dim oSurface As AeccSurface = GetSampledSurface(oSteam.SampleLineGroup)
-            .DTM = oSurface.Name
-            ' GetSampledSurface only returns TIN surfaces, so once a surface is found this
-            ' resolves to the Tin text.
-            Select Case oSurface.Type
-                Case AeccSurfaceType.aeccGrid
-                    .DTMType = My.Resources.LocalizedStrings.HECRAS_Txt_Grid
-                Case AeccSurfaceType.aeccGridVolume
-                    .DTMType = My.Resources.LocalizedStrings.HECRAS_Txt_GridVolume
-                Case AeccSurfaceType.aeccTin
-                    .DTMType = My.Resources.LocalizedStrings.HECRAS_Txt_Tin
-                Case Else
-                    .DTMType = My.Resources.LocalizedStrings.HECRAS_Txt_TinVolume
-            End Select
+            If oSurface IsNot Nothing Then
+                .DTM = oSurface.Name
+                ' GetSampledSurface only returns TIN surfaces, so once a surface is found this
+                ' resolves to the Tin text.
+                Select Case oSurface.Type
+                    Case AeccSurfaceType.aeccGrid
+                        .DTMType = My.Resources.LocalizedStrings.HECRAS_Txt_Grid
+                    Case AeccSurfaceType.aeccGridVolume
+                        .DTMType = My.Resources.LocalizedStrings.HECRAS_Txt_GridVolume
+                    Case AeccSurfaceType.aeccTin
+                        .DTMType = My.Resources.LocalizedStrings.HECRAS_Txt_Tin
+                    Case Else
+                        .DTMType = My.Resources.LocalizedStrings.HECRAS_Txt_TinVolume
+                End Select
+            End If
             .NumberOfReaches = m_oDataToReport.Reaches.Count
             .NumberOfCrossSection = m_oDataToReport.CrossSections.Count
             .MapProjection = AeccDb.Settings.DrawingSettings.UnitZoneSettings.CoordinateSystem.Projection
@@ -167,9 +169,10 @@ Friend Class HECRAS_ExtractData
                 oAeccAlignment.PointLocation(dStationAt, 0, dEasting, dNorthing)
                 sData(nEasting) = FormatCoordSettings(dEasting)
                 sData(nNorthing) = FormatCoordSettings(dNorthing)
+                ' With no TIN sampled surface the elevation stays empty, as for the end points.
                 Dim oSurface As AeccSurface = GetSampledSurface(oSteam.SampleLineGroup)
 
-                sData(nElevation) = FormatCoordSettings( _
+                If oSurface IsNot Nothing Then sData(nElevation) = FormatCoordSettings( _
                     oSurface.FindElevationAtXY(dEasting, dNorthing))
                 ' Station text includes station equations, unlike end points, which store the PI
                 ' number.

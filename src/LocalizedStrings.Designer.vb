@@ -154,6 +154,15 @@ Namespace My.Resources
         End Property
 
         '''<summary>
+        '''  Looks up a localized string similar to The report was not created: the data of the sample line group could not all be read from the drawing..
+        '''</summary>
+        Friend Shared ReadOnly Property HECRAS_Msg_ExtractErr() As String
+            Get
+                Return ResourceManager.GetString("HECRAS_Msg_ExtractErr", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
         '''  Looks up a localized string similar to BEGIN CROSS-SECTIONS:.
         '''</summary>
         Friend Shared ReadOnly Property HECRAS_Txt_BeginCross() As String

@@ -15,7 +15,7 @@ Partial Public Class ReportForm_HECRAS
     ' m_Alignments uses as a cache to store alignments within current drawing.
     Private Shared m_Alignments As New SortedDictionary(Of String, CAlignmentPIs)
 
-    'Dictionary of steams. Using the dictionary as a cache
+    'Dictionary of steams, keyed by StreamKey. Using the dictionary as a cache
     Private m_Steams As New Dictionary(Of String, CStream)
 
     ' FileWriter is used to write report
@@ -131,9 +131,9 @@ Partial Public Class ReportForm_HECRAS
                 For Each sline In alignment.SampleLineGroups
                     stream = New CStream
                     stream.SampleLineGroup = sline
-                    ' Groups are keyed by name alone across all alignments, so a group name
-                    ' repeated under another alignment makes Add throw.
-                    m_Steams.Add(sline.Name, stream)
+                    ' Groups are keyed by alignment and group name, since another alignment
+                    ' may hold a group of the same name.
+                    m_Steams.Add(StreamKey(alignment.Name, sline.Name), stream)
                 Next
             End If
         Next
@@ -147,7 +147,7 @@ Partial Public Class ReportForm_HECRAS
                     For Each sline In align.SampleLineGroups
                         stream = New CStream
                         stream.SampleLineGroup = sline
-                        m_Steams.Add(sline.Name, stream)
+                        m_Steams.Add(StreamKey(align.Name, sline.Name), stream)
                     Next
                 End If
             Next
@@ -207,10 +207,10 @@ Partial Public Class ReportForm_HECRAS
     End Sub
 
     Private Sub Button_Delete_Click() Handles Button_Delete.Click
-        If m_Steams.ContainsKey(Combo_LineGroup.Text) = False Then
+        If m_Steams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then
             Exit Sub
         End If
-        Dim stream As CStream = m_Steams.Item(Combo_LineGroup.Text)
+        Dim stream As CStream = m_Steams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
         Dim item As ListViewItem
         For Each item In ListView_Reachs.SelectedItems
             ' Reaches are removed from the stream by name, which is the item's first column.
@@ -224,10 +224,10 @@ Partial Public Class ReportForm_HECRAS
     End Sub
 
     Private Sub Button_AddLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_AddLink.Click
-        If m_Steams.ContainsKey(Combo_LineGroup.Text) = False Then
+        If m_Steams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then
             Exit Sub
         End If
-        Dim stream As CStream = m_Steams.Item(Combo_LineGroup.Text)
+        Dim stream As CStream = m_Steams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
         ' Station numbers are 1-based, matching GetStationByNum(1..PICounts), so the combo index
         ' is shifted by one; with nothing selected this passes 0.
         Dim fromPoint As Long = Combo_BeginPt.SelectedIndex + 1
@@ -249,10 +249,10 @@ Partial Public Class ReportForm_HECRAS
         ' Clearing the name also disables the station combos and the add button through
         ' TextName_TextChanged.
         TextBox_Name.Text = ""
-        If m_Steams.ContainsKey(Combo_LineGroup.Text) = False Then
+        If m_Steams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then
             Exit Sub
         End If
-        Dim stream As CStream = m_Steams.Item(Combo_LineGroup.Text)
+        Dim stream As CStream = m_Steams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
 
         ' The group's parent alignment formats the stations of the reach's PIs, including station
         ' equations.
@@ -344,7 +344,10 @@ Partial Public Class ReportForm_HECRAS
             ACADMsgBox(msg)
             Exit Sub
         End If
-        WriteReport()
+        If WriteReport() = False Then
+            ACADMsgBox(My.Resources.LocalizedStrings.HECRAS_Msg_ExtractErr)
+            Exit Sub
+        End If
         ' The path is quoted so paths with spaces open, and Notepad starts only after the file is
         ' closed.
         Shell("notepad.exe """ & ctlSavePath.SavePath & """", AppWinStyle.NormalFocus)
@@ -352,9 +355,9 @@ Partial Public Class ReportForm_HECRAS
 
     ''' <summary>
     ''' Runs the extract through WriteReportContent, between a title and date line and a completion
-    ''' line.
+    ''' line. False when the data could not be read; the file is then deleted.
     ''' </summary>
-    Private Sub WriteReport()
+    Private Function WriteReport() As Boolean
         ' False means overwrite, not append; with ASCII encoding, characters outside ASCII are
         ' written as '?'.
         m_FileWriter = My.Computer.FileSystem.OpenTextFileWriter(ctlSavePath.SavePath, False, System.Text.Encoding.ASCII)
@@ -363,30 +366,33 @@ Partial Public Class ReportForm_HECRAS
         ' The date uses the current culture's short date format.
         m_FileWriter.WriteLine(String.Format(My.Resources.LocalizedStrings.Common_Html_Date, Date.Now.ToShortDateString))
 
-        WriteReportContent()
+        WriteReport = WriteReportContent()
 
         m_FileWriter.WriteLine(My.Resources.LocalizedStrings.HECRAS_Txt_Complete & Date.Now.ToString)
         m_FileWriter.Close()
-    End Sub
+        If WriteReport = False Then IO.File.Delete(ctlSavePath.SavePath)
+    End Function
 
     ''' <summary>
     ''' Writes the header, the stream network with end points and reaches, and then the cross
-    ''' sections, stepping the progress bar per written point.
+    ''' sections, stepping the progress bar per written point. False, with nothing written, when
+    ''' the selected group is not in the cache or its data could not be read.
     ''' </summary>
-    Private Sub WriteReportContent()
+    Private Function WriteReportContent() As Boolean
         ' Any failing statement from here on is skipped and writing goes on, so WriteReport still
         ' closes the file, which may then hold only part of the report.
         On Error Resume Next
 
         ' Only the sample line group selected now is exported, not every group that has reaches.
-        Dim strea As CStream = m_Steams.Item(Combo_LineGroup.Text)
+        If m_Steams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then Return False
+        Dim strea As CStream = m_Steams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
 
         ' The bar maximum is the extract step count scaled by 1.2 plus one for the step below, so
         ' the extract and write steps fit; for example, 50 steps gives CInt(61.0) = 61.
         ctlProgressBar.ProgressBegin(CInt(HECRAS_ExtractData.StepCount(strea) * 1.2 + 1))
         ctlProgressBar.PerformStep()
 
-        HECRAS_ExtractData.ExtractData(strea, ctlProgressBar.ProgressBar)
+        If HECRAS_ExtractData.ExtractData(strea, ctlProgressBar.ProgressBar) = False Then Return False
 
         WriteBlankLine(2)
 
@@ -512,7 +518,8 @@ Partial Public Class ReportForm_HECRAS
         WriteBlankLine(1)
 
         ctlProgressBar.ProgressEnd()
-    End Sub
+        Return True
+    End Function
 
     Private Sub WriteBlankLine(ByVal num As Long)
         Dim index As Long
@@ -535,5 +542,12 @@ Partial Public Class ReportForm_HECRAS
     Private Sub openHelp()
         ReportUtilities.OpenHelp("IDH_AECC_REPORTS_CREATE_HEC_RAS_REPORT")
     End Sub
+
+    ''' <summary>
+    ''' The key of a sample line group's stream in m_Steams.
+    ''' </summary>
+    Private Shared Function StreamKey(ByVal alignmentName As String, ByVal groupName As String) As String
+        Return alignmentName & ControlChars.Tab & groupName
+    End Function
 
 End Class

@@ -38,7 +38,7 @@ Public Class ProfileListTests
     Public Sub ListsTheDesignProfilesOfSitelessAndSiteAlignmentsFirstChecked()
         Dim profiles As CtrlProfileListDesignView = Show("Creek.xml")
         Assert.Equal(2, list_.Items.Count)
-        Assert.Equal(" | FG Main | finished grade | 0+00.00 | 7+21.70 | Main Creek", Row(0))
+        Assert.Equal(" | FG Main | finished grade | 0+50.00 | 7+21.70 | Main Creek", Row(0))
         Assert.Equal(" | FG Trib | channel bottom | 1000 | 1328.01 | Tributary", Row(1))
         Assert.Equal(1, profiles.CheckedCount)
         Assert.True(list_.Items(0).Checked)
@@ -72,7 +72,7 @@ Public Class ProfileListTests
         Assert.Equal("", profiles.SelectedStationStartText)
         Assert.Null(profiles.SelectedStationStringWithEquations(50))
         list_.Items(0).Selected = True
-        Assert.Equal("0+00.00", startBox_.Text)
+        Assert.Equal("0+50.00", startBox_.Text)
         Assert.Equal("7+21.70", endBox_.Text)
         Assert.Equal(721.699, profiles.SelectedStationEndValue)
         Assert.Equal(721.7, profiles.SelectedStationEndRoundedValue, 6)

@@ -15,12 +15,21 @@ Public Class ReportFormTests
     End Function
 
     ''' <summary>
-    ''' Creates the report of reach R1 over every PI of the drawing's first alignment; afterCreate
-    ''' then works the dialog. Returns the report's path.
+    ''' The sample drawing with one text of it replaced.
     ''' </summary>
-    Private Shared Function Report(ByVal drawing As String, Optional ByVal afterCreate As Action(Of Form) = Nothing) As String
+    Private Shared Function Drawing(ByVal text As String, ByVal replacement As String) As String
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
+        File.WriteAllText(path, File.ReadAllText("Creek.xml").Replace(text, replacement))
+        Return path
+    End Function
+
+    ''' <summary>
+    ''' Creates the report of reach R1 over every PI of the drawing's first alignment; afterCreate
+    ''' then works the dialog. Returns the report's path, and the messages shown.
+    ''' </summary>
+    Private Shared Function Report(ByVal drawing As String, Optional ByVal afterCreate As Action(Of Form) = Nothing, Optional ByRef messages As List(Of String) = Nothing) As String
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".geo")
-        RunReport(drawing,
+        messages = RunReport(drawing,
             Sub(form)
                 AddReach(form, "R1", 0, 4)
                 Find(Of TextBox)(form, "TextBox_SaveReport").Text = path
@@ -32,10 +41,13 @@ Public Class ReportFormTests
 
     <Fact>
     Public Sub ChoosingAnAlignmentRefillsTheGroupAndStationCombos()
-        RunReport("Creek.xml",
+        ' Each alignment holds a group named SL-Main; each group keeps its own reaches.
+        RunReport(Drawing("SL-Trib", "SL-Main"),
             Sub(form)
+                AddReach(form, "R1", 0, 4)
                 Find(Of ComboBox)(form, "Combo_Align").SelectedItem = "Tributary"
-                Assert.Equal({"SL-Trib"}, Find(Of ComboBox)(form, "Combo_LineGroup").Items.Cast(Of String)())
+                Assert.Equal({"SL-Main"}, Find(Of ComboBox)(form, "Combo_LineGroup").Items.Cast(Of String)())
+                Assert.Empty(Rows(form))
                 Dim begins As ComboBox = Find(Of ComboBox)(form, "Combo_BeginPt")
                 Assert.Equal({"10+00.00", "11+11.80", "12+23.61", "13+28.01"}, begins.Items.Cast(Of String)())
                 Assert.Equal(0, begins.SelectedIndex)
@@ -128,9 +140,28 @@ Public Class ReportFormTests
 
     <Fact>
     Public Sub CoordinatesFollowTheDrawingsPrecisionAndRounding()
-        Dim drawing As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
-        File.WriteAllText(drawing, File.ReadAllText("Creek.xml").Replace("CoordinatePrecision=""3"" CoordinateRounding=""Normal""", "CoordinatePrecision=""1"" CoordinateRounding=""Truncate"""))
-        Assert.Contains("ENDPOINT: 100.0, 100.0, 97.6, 1.00", File.ReadAllText(Report(drawing)))
+        Dim path As String = Report(Drawing("CoordinatePrecision=""3"" CoordinateRounding=""Normal""", "CoordinatePrecision=""1"" CoordinateRounding=""Truncate"""))
+        Assert.Contains("ENDPOINT: 100.0, 100.0, 97.6, 1.00", File.ReadAllText(path))
+    End Sub
+
+    <Fact>
+    Public Sub WithoutATinSampledOnlyTheElevationsAndTheSurfaceStayEmpty()
+        ' A report over the TIN first, of which the next report keeps nothing.
+        Report("Creek.xml")
+        Dim path As String = Report(Drawing("<SampleLineGroup Name=""SL-Main"" Surfaces=""EG"">", "<SampleLineGroup Name=""SL-Main"" Surfaces="""">"))
+        Dim lines As String() = File.ReadAllLines(path).Select(Function(line) line.Trim()).ToArray()
+        For Each line As String In {"DTM TYPE:", "DTM:", "NUMBER OF REACHES: 1.00", "NUMBER OF CROSS-SECTIONS: 6.00", "MAP PROJECTION: UTM83-17",
+                                    "DATUM: NAD83", "ENDPOINT: 100.000, 100.000, , 1.00", "REACH ID: R1", "400.000, 200.000, , 3+41.42"}
+            Assert.Contains(line, lines)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub APointOffTheSurfaceWritesNoReportAndSaysSo()
+        Dim messages As List(Of String) = Nothing
+        Dim path As String = Report(Drawing("<PI X=""700"" Y=""350""/>", "<PI X=""700"" Y=""650""/>"), messages:=messages)
+        Assert.Equal({Text("HECRAS_Msg_ExtractErr")}, messages)
+        Assert.False(File.Exists(path))
     End Sub
 
     <Fact>
