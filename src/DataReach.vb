@@ -1,5 +1,5 @@
 Friend Class DataReach
-    Public SteamID As String
+    Public StreamID As String
     Public ReachID As String
     Public FromPoint As Long
     Public ToPoint As Long

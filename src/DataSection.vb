@@ -1,5 +1,5 @@
 Friend Class DataSection
-    Public SteamID As String
+    Public StreamID As String
     Public ReachID As String
     Public Station As String
     ''' <summary>

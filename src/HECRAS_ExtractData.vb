@@ -41,31 +41,31 @@ Friend Class HECRAS_ExtractData
     ''' Total is the PI count plus, per reach, |BeginPt - EndPt| and the sample-line count; e.g. 10
     ''' PIs, one reach 2 to 5, 20 sample lines gives 10 + 3 + 20 = 33.
     ''' </summary>
-    Public Shared Function StepCount(ByVal oSteam As CStream) As Integer
-        Dim oAlignment As CAlignmentPIs = ReportForm_HECRAS.Alignment(oSteam.SampleLineGroup.Parent.Name)
+    Public Shared Function StepCount(ByVal oStream As CStream) As Integer
+        Dim oAlignment As CAlignmentPIs = ReportForm_HECRAS.Alignment(oStream.SampleLineGroup.Parent.Name)
         Dim nPtCount As Integer = oAlignment.PICounts
         Dim oReach As CReachRegion
-        For Each oReach In oSteam.m_Reaches.Values
+        For Each oReach In oStream.m_Reaches.Values
 
             nPtCount += Math.Abs((oReach.BeginPt - oReach.EndPt))
         Next
         Dim oSectionLine As AeccSampleLine
-        For Each oReach In oSteam.m_Reaches.Values
-            For Each oSectionLine In oSteam.SampleLineGroup.SampleLines
+        For Each oReach In oStream.m_Reaches.Values
+            For Each oSectionLine In oStream.SampleLineGroup.SampleLines
                 nPtCount += 1
 
             Next
         Next
         Return nPtCount
     End Function
-    Public Shared Function ExtractData(ByVal oSteam As CStream, _
+    Public Shared Function ExtractData(ByVal oStream As CStream, _
                                        ByVal ProgBar As System.Windows.Forms.ProgressBar) As Boolean
         ' A failing statement is skipped and execution continues, so a failed call leaves its
         ' field empty; the result is then False.
         On Error Resume Next
         m_oDataToReport.Clear()
 
-        Dim othisAlignment As CAlignmentPIs = ReportForm_HECRAS.Alignment(oSteam.SampleLineGroup.Parent.Name)
+        Dim othisAlignment As CAlignmentPIs = ReportForm_HECRAS.Alignment(oStream.SampleLineGroup.Parent.Name)
         Dim oAlignment As AeccAlignment
         oAlignment = othisAlignment.Alignment
         ' Runs from 1 to PICounts, the same keys CAlignmentPIs assigns.
@@ -82,7 +82,7 @@ Friend Class HECRAS_ExtractData
 
 
             ' With no TIN sampled surface this is Nothing, and the elevation slot stays empty.
-            Dim oSurface As AeccSurface = GetSampledSurface(oSteam.SampleLineGroup)
+            Dim oSurface As AeccSurface = GetSampledSurface(oStream.SampleLineGroup)
 
             If oSurface IsNot Nothing Then sData(nElevation) = FormatCoordSettings(oSurface.FindElevationAtXY(dEasting, dNorthing))
             ' The "N" format adds group separators and two decimals; e.g. 3 becomes "3.00" under
@@ -92,16 +92,16 @@ Friend Class HECRAS_ExtractData
             ProgBar.PerformStep()
         Next
 
-        GetReachesData(oSteam, ProgBar)
-        GetSectionsData(oSteam, ProgBar)
+        GetReachesData(oStream, ProgBar)
+        GetSectionsData(oStream, ProgBar)
 
         ' Must run after reaches and sections, because it reads their counts.
-        GetHeaderData(oSteam)
+        GetHeaderData(oStream)
         Return Err.Number = 0
     End Function
 
-    Private Shared Sub GetHeaderData(ByVal oSteam As CStream)
-        Dim oSampleLinesGroup As AeccSampleLineGroup = oSteam.SampleLineGroup
+    Private Shared Sub GetHeaderData(ByVal oStream As CStream)
+        Dim oSampleLinesGroup As AeccSampleLineGroup = oStream.SampleLineGroup
         Dim oUnitType As AeccDrawingUnitType
         oUnitType = AeccDb.Settings.DrawingSettings.UnitZoneSettings.DrawingUnits
         With m_oDataToReport.header
@@ -111,7 +111,7 @@ Friend Class HECRAS_ExtractData
             Else : .Units = My.Resources.LocalizedStrings.HECRAS_Txt_Metric
             End If
             ' With no TIN sampled surface, the surface's name and type stay empty.
-            Dim oSurface As AeccSurface = GetSampledSurface(oSteam.SampleLineGroup)
+            Dim oSurface As AeccSurface = GetSampledSurface(oStream.SampleLineGroup)
             If oSurface IsNot Nothing Then
                 .DTM = oSurface.Name
                 ' GetSampledSurface only returns TIN surfaces, so once a surface is found this
@@ -134,32 +134,32 @@ Friend Class HECRAS_ExtractData
         End With
     End Sub
 
-    Private Shared Sub GetReachesData(ByVal oSteam As CStream, _
+    Private Shared Sub GetReachesData(ByVal oStream As CStream, _
                                       ByVal ProgBar As System.Windows.Forms.ProgressBar)
-        Dim oAlignment As CAlignmentPIs = ReportForm_HECRAS.Alignment(oSteam.SampleLineGroup.Parent.Name)
+        Dim oAlignment As CAlignmentPIs = ReportForm_HECRAS.Alignment(oStream.SampleLineGroup.Parent.Name)
         Dim oAeccAlignment As AeccAlignment
         oAeccAlignment = oAlignment.Alignment
-        Dim sSteamName As String
+        Dim sReachName As String
         Dim oReach As DataReach
-        Dim oSteamReach As CReachRegion
-        For Each sSteamName In oSteam.m_Reaches.Keys
+        Dim oStreamReach As CReachRegion
+        For Each sReachName In oStream.m_Reaches.Keys
             oReach = New DataReach
-            oSteamReach = oSteam.m_Reaches(sSteamName)
+            oStreamReach = oStream.m_Reaches(sReachName)
 
-            oReach.SteamID = oSteam.SampleLineGroup.Parent.Name
-            oReach.ReachID = sSteamName
+            oReach.StreamID = oStream.SampleLineGroup.Parent.Name
+            oReach.ReachID = sReachName
             ' Round-trips through the "N" format; e.g. 3 becomes "3.00" and then 3 again.
-            oReach.FromPoint = CLng(oSteamReach.BeginPt.ToString("N"))
-            oReach.ToPoint = CLng(oSteamReach.EndPt.ToString("N"))
+            oReach.FromPoint = CLng(oStreamReach.BeginPt.ToString("N"))
+            oReach.ToPoint = CLng(oStreamReach.EndPt.ToString("N"))
 
             Dim nStep As Long
             ' Both ends are inclusive in either direction; e.g. 5 to 2 yields PIs 5, 4, 3, 2.
-            If oSteamReach.BeginPt < oSteamReach.EndPt Then
+            If oStreamReach.BeginPt < oStreamReach.EndPt Then
                 nStep = 1
             Else : nStep = -1
             End If
             Dim lindex As Long
-            For lindex = oSteamReach.BeginPt To oSteamReach.EndPt Step nStep
+            For lindex = oStreamReach.BeginPt To oStreamReach.EndPt Step nStep
                 Dim sData(3) As String
                 Dim dStationAt As Double
                 Dim dEasting As Double
@@ -170,7 +170,7 @@ Friend Class HECRAS_ExtractData
                 sData(nEasting) = FormatCoordSettings(dEasting)
                 sData(nNorthing) = FormatCoordSettings(dNorthing)
                 ' With no TIN sampled surface the elevation stays empty, as for the end points.
-                Dim oSurface As AeccSurface = GetSampledSurface(oSteam.SampleLineGroup)
+                Dim oSurface As AeccSurface = GetSampledSurface(oStream.SampleLineGroup)
 
                 If oSurface IsNot Nothing Then sData(nElevation) = FormatCoordSettings( _
                     oSurface.FindElevationAtXY(dEasting, dNorthing))
@@ -185,12 +185,12 @@ Friend Class HECRAS_ExtractData
         Next
     End Sub
 
-    Private Shared Sub GetSectionsData(ByVal oSteam As CStream, _
+    Private Shared Sub GetSectionsData(ByVal oStream As CStream, _
                                        ByVal ProgBar As System.Windows.Forms.ProgressBar)
-        Dim oAlignment As CAlignmentPIs = ReportForm_HECRAS.Alignment(oSteam.SampleLineGroup.Parent.Name)
-        Dim sSteamName As String
+        Dim oAlignment As CAlignmentPIs = ReportForm_HECRAS.Alignment(oStream.SampleLineGroup.Parent.Name)
+        Dim sReachName As String
         Dim dStationStart As Double, dStationEnd As Double
-        Dim oSteamReach As CReachRegion
+        Dim oStreamReach As CReachRegion
         Dim nPrecision As Integer
         Dim nRounding As AeccRoundingType
         Dim oStationSettings As AeccSettingsStation
@@ -207,15 +207,15 @@ Friend Class HECRAS_ExtractData
 
         Dim oSection As DataSection
         Dim oVertexNew As AeccSampleLineVertex, oVertextCurrent As AeccSampleLineVertex, Vertices As Collection, oSampleLineVertices As AeccSampleLineVertices
-        For Each sSteamName In oSteam.m_Reaches.Keys
-            oSteamReach = oSteam.m_Reaches(sSteamName)
-            dStationStart = oAlignment.GetStationByNum(oSteamReach.BeginPt)
-            dStationEnd = oAlignment.GetStationByNum(oSteamReach.EndPt)
+        For Each sReachName In oStream.m_Reaches.Keys
+            oStreamReach = oStream.m_Reaches(sReachName)
+            dStationStart = oAlignment.GetStationByNum(oStreamReach.BeginPt)
+            dStationEnd = oAlignment.GetStationByNum(oStreamReach.EndPt)
 
 
             ' Reset for each reach, so duplicate detection starts afresh per reach.
             dLastStationValue = -999999.999999
-            For Each oSampLine In oSteam.SampleLineGroup.SampleLines
+            For Each oSampLine In oStream.SampleLineGroup.SampleLines
                 dNewStation = oSampLine.Station
                 ' Only consecutive sample lines are compared; a line whose RoundVal/Val value
                 ' equals the previous one is skipped.
@@ -230,9 +230,9 @@ Friend Class HECRAS_ExtractData
                 If (dNewStation >= dStationStart And dNewStation <= dStationEnd) _
                 Or (dNewStation <= dStationStart And dNewStation >= dStationEnd) Then
                     oSection = New DataSection
-                    oSection.SteamID = oSteam.SampleLineGroup.Parent.Name
-                    oSection.ReachID = sSteamName
-                    oSection.Station = oSteam.SampleLineGroup.Parent.GetStationStringWithEquations(dNewStation)
+                    oSection.StreamID = oStream.SampleLineGroup.Parent.Name
+                    oSection.ReachID = sReachName
+                    oSection.Station = oStream.SampleLineGroup.Parent.GetStationStringWithEquations(dNewStation)
 
 
                     ' Insertion sort by StationOffset; the strict < places equal offsets after
@@ -270,7 +270,7 @@ Friend Class HECRAS_ExtractData
 
                     ' dLastStation and dNewStationValue receive easting and northing here;
                     ' dLastStationValue was already set, so the duplicate check is unaffected.
-                    oSteam.SampleLineGroup.Parent.PointLocation(dNewStation, 0, dLastStation, dNewStationValue)
+                    oStream.SampleLineGroup.Parent.PointLocation(dNewStation, 0, dLastStation, dNewStationValue)
                     Dim sData(1) As String
                     sData(0) = FormatCoordSettings(dLastStation)
                     sData(1) = FormatCoordSettings(dNewStationValue)

@@ -15,8 +15,8 @@ Partial Public Class ReportForm_HECRAS
     ' m_Alignments uses as a cache to store alignments within current drawing.
     Private Shared m_Alignments As New SortedDictionary(Of String, CAlignmentPIs)
 
-    'Dictionary of steams, keyed by StreamKey. Using the dictionary as a cache
-    Private m_Steams As New Dictionary(Of String, CStream)
+    'Dictionary of streams, keyed by StreamKey. Using the dictionary as a cache
+    Private m_Streams As New Dictionary(Of String, CStream)
 
     ' FileWriter is used to write report
     Private m_FileWriter As IO.StreamWriter
@@ -110,7 +110,7 @@ Partial Public Class ReportForm_HECRAS
         ' m_Alignments is Shared and outlives the form, so it is cleared to drop alignments from
         ' an earlier opening.
         m_Alignments.Clear()
-        m_Steams.Clear()
+        m_Streams.Clear()
 
         Dim alignment As AeccAlignment
         Dim site As AeccSite
@@ -127,13 +127,13 @@ Partial Public Class ReportForm_HECRAS
                 sdata = New CAlignmentPIs()
                 sdata.Alignment = alignment
                 m_Alignments.Add(alignment.Name, sdata)
-                'Get sample lines within alignment and add to m_Steam
+                'Get sample lines within alignment and add to m_Streams
                 For Each sline In alignment.SampleLineGroups
                     stream = New CStream
                     stream.SampleLineGroup = sline
                     ' Groups are keyed by alignment and group name, since another alignment
                     ' may hold a group of the same name.
-                    m_Steams.Add(StreamKey(alignment.Name, sline.Name), stream)
+                    m_Streams.Add(StreamKey(alignment.Name, sline.Name), stream)
                 Next
             End If
         Next
@@ -147,7 +147,7 @@ Partial Public Class ReportForm_HECRAS
                     For Each sline In align.SampleLineGroups
                         stream = New CStream
                         stream.SampleLineGroup = sline
-                        m_Steams.Add(StreamKey(align.Name, sline.Name), stream)
+                        m_Streams.Add(StreamKey(align.Name, sline.Name), stream)
                     Next
                 End If
             Next
@@ -207,10 +207,10 @@ Partial Public Class ReportForm_HECRAS
     End Sub
 
     Private Sub Button_Delete_Click() Handles Button_Delete.Click
-        If m_Steams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then
+        If m_Streams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then
             Exit Sub
         End If
-        Dim stream As CStream = m_Steams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
+        Dim stream As CStream = m_Streams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
         Dim item As ListViewItem
         For Each item In ListView_Reachs.SelectedItems
             ' Reaches are removed from the stream by name, which is the item's first column.
@@ -224,10 +224,10 @@ Partial Public Class ReportForm_HECRAS
     End Sub
 
     Private Sub Button_AddLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_AddLink.Click
-        If m_Steams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then
+        If m_Streams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then
             Exit Sub
         End If
-        Dim stream As CStream = m_Steams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
+        Dim stream As CStream = m_Streams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
         ' Station numbers are 1-based, matching GetStationByNum(1..PICounts), so the combo index
         ' is shifted by one; with nothing selected this passes 0.
         Dim fromPoint As Long = Combo_BeginPt.SelectedIndex + 1
@@ -249,10 +249,10 @@ Partial Public Class ReportForm_HECRAS
         ' Clearing the name also disables the station combos and the add button through
         ' TextName_TextChanged.
         TextBox_Name.Text = ""
-        If m_Steams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then
+        If m_Streams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then
             Exit Sub
         End If
-        Dim stream As CStream = m_Steams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
+        Dim stream As CStream = m_Streams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
 
         ' The group's parent alignment formats the stations of the reach's PIs, including station
         ' equations.
@@ -384,15 +384,15 @@ Partial Public Class ReportForm_HECRAS
         On Error Resume Next
 
         ' Only the sample line group selected now is exported, not every group that has reaches.
-        If m_Steams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then Return False
-        Dim strea As CStream = m_Steams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
+        If m_Streams.ContainsKey(StreamKey(Combo_Align.Text, Combo_LineGroup.Text)) = False Then Return False
+        Dim stream As CStream = m_Streams.Item(StreamKey(Combo_Align.Text, Combo_LineGroup.Text))
 
         ' The bar maximum is the extract step count scaled by 1.2 plus one for the step below, so
         ' the extract and write steps fit; for example, 50 steps gives CInt(61.0) = 61.
-        ctlProgressBar.ProgressBegin(CInt(HECRAS_ExtractData.StepCount(strea) * 1.2 + 1))
+        ctlProgressBar.ProgressBegin(CInt(HECRAS_ExtractData.StepCount(stream) * 1.2 + 1))
         ctlProgressBar.PerformStep()
 
-        If HECRAS_ExtractData.ExtractData(strea, ctlProgressBar.ProgressBar) = False Then Return False
+        If HECRAS_ExtractData.ExtractData(stream, ctlProgressBar.ProgressBar) = False Then Return False
 
         WriteBlankLine(2)
 
@@ -453,7 +453,7 @@ Partial Public Class ReportForm_HECRAS
             reach = reaches(reachIndex)
             WriteBlankLine(1)
             WriteLineWithSpaces(l0, My.Resources.LocalizedStrings.HECRAS_Txt_Reach)
-            WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_StreamID & " " & reach.SteamID)
+            WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_StreamID & " " & reach.StreamID)
             WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_ReachID & " " & reach.ReachID)
             WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_FromPt & " " & reach.FromPoint.ToString("N"))
             WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_ToPt & " " & reach.ToPoint.ToString("N"))
@@ -491,7 +491,7 @@ Partial Public Class ReportForm_HECRAS
 
             WriteBlankLine(1)
             WriteLineWithSpaces(l0, My.Resources.LocalizedStrings.HECRAS_Txt_CrossSection)
-            WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_StreamID & " " & crossSec.SteamID)
+            WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_StreamID & " " & crossSec.StreamID)
             WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_ReachID & " " & crossSec.ReachID)
             WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_Station & " " & crossSec.Station)
             WriteLineWithSpaces(l1, My.Resources.LocalizedStrings.HECRAS_Txt_CutLine)
@@ -544,7 +544,7 @@ Partial Public Class ReportForm_HECRAS
     End Sub
 
     ''' <summary>
-    ''' The key of a sample line group's stream in m_Steams.
+    ''' The key of a sample line group's stream in m_Streams.
     ''' </summary>
     Private Shared Function StreamKey(ByVal alignmentName As String, ByVal groupName As String) As String
         Return alignmentName & ControlChars.Tab & groupName
