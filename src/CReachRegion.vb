@@ -19,10 +19,10 @@ Friend Class CReachRegion
     ''' Begin must be at least 1 and differ from end; end may be below begin, giving a reach walked
     ''' backwards.
     ''' </summary>
-    Public Function SetValue(ByVal dBeginPt As Long, ByVal dEndPt As Long) As Boolean
-        If dBeginPt <> dEndPt And dBeginPt >= 1 Then
-            mBeginPt = dBeginPt
-            mEndPt = dEndPt
+    Public Function SetValue(ByVal lBeginPt As Long, ByVal lEndPt As Long) As Boolean
+        If lBeginPt <> lEndPt And lBeginPt >= 1 Then
+            mBeginPt = lBeginPt
+            mEndPt = lEndPt
             Return True
         Else : Return False
         End If

@@ -259,13 +259,13 @@ Public Class CtrlProfileListDesignView
     ''' Returns Nothing when nothing is selected or the alignment call fails.
     ''' </summary>
     Public Function SelectedStationStringWithEquations(ByVal rawStation As Double) As String
-        Dim strStartingStation As String
+        Dim strStation As String
         Try
-            strStartingStation = SelectedProfile.Alignment.GetStationStringWithEquations(rawStation)
+            strStation = SelectedProfile.Alignment.GetStationStringWithEquations(rawStation)
         Catch ex As Exception
             Return Nothing
         End Try
-        Return strStartingStation
+        Return strStation
     End Function
     ''' <summary>
     ''' Acts only on the first selected row. With no selection it does nothing.

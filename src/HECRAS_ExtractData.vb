@@ -74,7 +74,7 @@ Friend Class HECRAS_ExtractData
 
             Dim dEasting As Double
             Dim dNorthing As Double, dStationAt As Double
-            dStationAt = othisAlignment.GetStationByNum(oindex)
+            dStationAt = othisAlignment.GetStationByNum(oIndex)
             ' Offset 0 gives the point on the centerline itself.
             oAlignment.PointLocation(dStationAt, 0, dEasting, dNorthing)
             sData(nEasting) = FormatCoordSettings(dEasting)
@@ -200,13 +200,13 @@ Friend Class HECRAS_ExtractData
         nPrecision = oStationSettings.Precision.Value
         nRounding = oStationSettings.Rounding.Value
 
-        Dim dNewStation, dLastStation As Double
+        Dim dNewStation, dEasting, dNorthing As Double
         Dim oSampLine As AeccSampleLine, dLastStationValue, dNewStationValue As Double
 
         Dim i, j As Integer
 
         Dim oSection As DataSection
-        Dim oVertexNew As AeccSampleLineVertex, oVertextCurrent As AeccSampleLineVertex, Vertices As Collection, oSampleLineVertices As AeccSampleLineVertices
+        Dim oVertexNew As AeccSampleLineVertex, oVertexCurrent As AeccSampleLineVertex, Vertices As Collection, oSampleLineVertices As AeccSampleLineVertices
         For Each sReachName In oStream.m_Reaches.Keys
             oStreamReach = oStream.m_Reaches(sReachName)
             dStationStart = oAlignment.GetStationByNum(oStreamReach.BeginPt)
@@ -243,8 +243,8 @@ Friend Class HECRAS_ExtractData
                     For i = 1 To oSampleLineVertices.Count - 1
                         oVertexNew = oSampleLineVertices.Item(i)
                         For j = 1 To Vertices.Count
-                            oVertextCurrent = Vertices.Item(j)
-                            If oVertexNew.StationOffset < oVertextCurrent.StationOffset Then
+                            oVertexCurrent = Vertices.Item(j)
+                            If oVertexNew.StationOffset < oVertexCurrent.StationOffset Then
                                 Exit For
                             End If
                         Next j
@@ -262,18 +262,17 @@ Friend Class HECRAS_ExtractData
                     For i = 0 To oSampleLineVertices.CountLeft - 1
                         Dim sTempData(1) As String
 
-                        oVertextCurrent = Vertices.Item(i + 1)
-                        sTempData(0) = FormatCoordSettings(oVertextCurrent.Location(0))
-                        sTempData(1) = FormatCoordSettings(oVertextCurrent.Location(1))
+                        oVertexCurrent = Vertices.Item(i + 1)
+                        sTempData(0) = FormatCoordSettings(oVertexCurrent.Location(0))
+                        sTempData(1) = FormatCoordSettings(oVertexCurrent.Location(1))
                         oSection.CutLines.Add(sTempData)
                     Next i
 
-                    ' dLastStation and dNewStationValue receive easting and northing here;
-                    ' dLastStationValue was already set, so the duplicate check is unaffected.
-                    oStream.SampleLineGroup.Parent.PointLocation(dNewStation, 0, dLastStation, dNewStationValue)
+                    ' The centerline point at the sample line's station, between the left and right parts.
+                    oStream.SampleLineGroup.Parent.PointLocation(dNewStation, 0, dEasting, dNorthing)
                     Dim sData(1) As String
-                    sData(0) = FormatCoordSettings(dLastStation)
-                    sData(1) = FormatCoordSettings(dNewStationValue)
+                    sData(0) = FormatCoordSettings(dEasting)
+                    sData(1) = FormatCoordSettings(dNorthing)
                     oSection.CutLines.Add(sData)
 
 
@@ -281,9 +280,9 @@ Friend Class HECRAS_ExtractData
                         Dim sTempData(1) As String
 
                         ' Right vertices follow the left ones in the sorted list.
-                        oVertextCurrent = Vertices.Item(oSampleLineVertices.CountLeft + i + 1)
-                        sTempData(0) = FormatCoordSettings(oVertextCurrent.Location(0))
-                        sTempData(1) = FormatCoordSettings(oVertextCurrent.Location(1))
+                        oVertexCurrent = Vertices.Item(oSampleLineVertices.CountLeft + i + 1)
+                        sTempData(0) = FormatCoordSettings(oVertexCurrent.Location(0))
+                        sTempData(1) = FormatCoordSettings(oVertexCurrent.Location(1))
                         oSection.CutLines.Add(sTempData)
                     Next i
 
