@@ -2,8 +2,7 @@ Imports Autodesk.AECC.Interop.Land
 
 Friend Class CStream
     Private m_SampleLineGroup As AeccSampleLineGroup
-    Public _
-       m_Reaches As New Dictionary(Of String, CReachRegion)
+    Public m_Reaches As New Dictionary(Of String, CReachRegion)
     ''' <summary>
     ''' Returns False for a duplicate name or a range SetValue rejects; an existing reach is never
     ''' overwritten.

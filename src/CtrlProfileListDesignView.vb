@@ -76,8 +76,7 @@ Public Class CtrlProfileListDesignView
 
             ' The localized text carries an &DrawingName& placeholder that is replaced with the
             ' document name.
-            Dim s As String = show.Replace("&DrawingName&", AeccDoc.Name)
-            ACADMsgBox(s, Nothing)
+            ACADMsgBox(show.Replace("&DrawingName&", AeccDoc.Name), Nothing)
         End If
 
         Return lCount
@@ -86,7 +85,7 @@ Public Class CtrlProfileListDesignView
     Private Sub FillListView_Profile()
         ' An error in any COM call is skipped and the next statement still runs.
         On Error Resume Next
-        Dim bFirst As Object = True
+        Dim bFirst As Boolean = True
         Dim item As ListViewItem
         Dim lProfileCount As Long
         Dim lCurProfile As Long = 0

@@ -27,7 +27,7 @@ Public Class CtrlSaveFileEx
         Try
             Dim img As Bitmap = My.Resources.FileSelectionBmp
             img.MakeTransparent(Color.White)
-            buttonSelectFile_.Image = CType(img, Image)
+            buttonSelectFile_.Image = img
             buttonSelectFile_.ImageAlign = ContentAlignment.MiddleCenter
         Catch ex As Exception
         End Try

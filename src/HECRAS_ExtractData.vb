@@ -47,7 +47,7 @@ Friend Class HECRAS_ExtractData
         Dim oReach As CReachRegion
         For Each oReach In oStream.m_Reaches.Values
 
-            nPtCount += Math.Abs((oReach.BeginPt - oReach.EndPt))
+            nPtCount += Math.Abs(oReach.BeginPt - oReach.EndPt)
         Next
         Dim oSectionLine As AeccSampleLine
         For Each oReach In oStream.m_Reaches.Values
@@ -101,7 +101,6 @@ Friend Class HECRAS_ExtractData
     End Function
 
     Private Shared Sub GetHeaderData(ByVal oStream As CStream)
-        Dim oSampleLinesGroup As AeccSampleLineGroup = oStream.SampleLineGroup
         Dim oUnitType As AeccDrawingUnitType
         oUnitType = AeccDb.Settings.DrawingSettings.UnitZoneSettings.DrawingUnits
         With m_oDataToReport.header
@@ -148,9 +147,8 @@ Friend Class HECRAS_ExtractData
 
             oReach.StreamID = oStream.SampleLineGroup.Parent.Name
             oReach.ReachID = sReachName
-            ' Round-trips through the "N" format; e.g. 3 becomes "3.00" and then 3 again.
-            oReach.FromPoint = CLng(oStreamReach.BeginPt.ToString("N"))
-            oReach.ToPoint = CLng(oStreamReach.EndPt.ToString("N"))
+            oReach.FromPoint = oStreamReach.BeginPt
+            oReach.ToPoint = oStreamReach.EndPt
 
             Dim nStep As Long
             ' Both ends are inclusive in either direction; e.g. 5 to 2 yields PIs 5, 4, 3, 2.

@@ -340,8 +340,7 @@ Partial Public Class ReportForm_HECRAS
         ' The list view only ever shows the reaches of the selected group, so this checks that
         ' group alone.
         If ListView_Reachs.Items.Count = 0 Then
-            Dim msg As String = My.Resources.LocalizedStrings.HECRAS_Msg_NoReach
-            ACADMsgBox(msg)
+            ACADMsgBox(My.Resources.LocalizedStrings.HECRAS_Msg_NoReach)
             Exit Sub
         End If
         If WriteReport() = False Then
@@ -361,8 +360,7 @@ Partial Public Class ReportForm_HECRAS
         ' False means overwrite, not append; with ASCII encoding, characters outside ASCII are
         ' written as '?'.
         m_FileWriter = My.Computer.FileSystem.OpenTextFileWriter(ctlSavePath.SavePath, False, System.Text.Encoding.ASCII)
-        Dim reportName As String = My.Resources.LocalizedStrings.HECRAS_Txt_Report
-        m_FileWriter.WriteLine(reportName)
+        m_FileWriter.WriteLine(My.Resources.LocalizedStrings.HECRAS_Txt_Report)
         ' The date uses the current culture's short date format.
         m_FileWriter.WriteLine(String.Format(My.Resources.LocalizedStrings.Common_Html_Date, Date.Now.ToShortDateString))
 
