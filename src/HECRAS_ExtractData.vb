@@ -261,16 +261,16 @@ Friend Class HECRAS_ExtractData
                         Dim sTempData(1) As String
 
                         oVertexCurrent = Vertices.Item(i + 1)
-                        sTempData(0) = FormatCoordSettings(oVertexCurrent.Location(0))
-                        sTempData(1) = FormatCoordSettings(oVertexCurrent.Location(1))
+                        sTempData(nEasting) = FormatCoordSettings(oVertexCurrent.Location(nEasting))
+                        sTempData(nNorthing) = FormatCoordSettings(oVertexCurrent.Location(nNorthing))
                         oSection.CutLines.Add(sTempData)
                     Next i
 
                     ' The centerline point at the sample line's station, between the left and right parts.
                     oStream.SampleLineGroup.Parent.PointLocation(dNewStation, 0, dEasting, dNorthing)
                     Dim sData(1) As String
-                    sData(0) = FormatCoordSettings(dEasting)
-                    sData(1) = FormatCoordSettings(dNorthing)
+                    sData(nEasting) = FormatCoordSettings(dEasting)
+                    sData(nNorthing) = FormatCoordSettings(dNorthing)
                     oSection.CutLines.Add(sData)
 
 
@@ -279,8 +279,8 @@ Friend Class HECRAS_ExtractData
 
                         ' Right vertices follow the left ones in the sorted list.
                         oVertexCurrent = Vertices.Item(oSampleLineVertices.CountLeft + i + 1)
-                        sTempData(0) = FormatCoordSettings(oVertexCurrent.Location(0))
-                        sTempData(1) = FormatCoordSettings(oVertexCurrent.Location(1))
+                        sTempData(nEasting) = FormatCoordSettings(oVertexCurrent.Location(nEasting))
+                        sTempData(nNorthing) = FormatCoordSettings(oVertexCurrent.Location(nNorthing))
                         oSection.CutLines.Add(sTempData)
                     Next i
 

@@ -437,7 +437,8 @@ Partial Public Class ReportForm_HECRAS
         For index = 1 To endPts.Count
             endP = endPts(index)
             ' Each end point holds four values filled into the resource format.
-            endStr = String.Format(My.Resources.LocalizedStrings.HECRAS_Txt_EndPoint, endP(0), endP(1), endP(2), endP(3))
+            endStr = String.Format(My.Resources.LocalizedStrings.HECRAS_Txt_EndPoint, endP(HECRAS_ExtractData.nEasting), _
+                endP(HECRAS_ExtractData.nNorthing), endP(HECRAS_ExtractData.nElevation), endP(HECRAS_ExtractData.nID))
             WriteLineWithSpaces(l0, endStr)
             ctlProgressBar.PerformStep()
 
@@ -463,7 +464,8 @@ Partial Public Class ReportForm_HECRAS
             For ctlPtsIndex = 1 To reach.EndPoints.Count
                 ctlPt = reach.EndPoints(ctlPtsIndex)
                 ' Each centerline point holds four values filled into the resource format.
-                ctlPtStr = String.Format(My.Resources.LocalizedStrings.HECRAS_Txt_CenterLine_Value, ctlPt(0), ctlPt(1), ctlPt(2), ctlPt(3))
+                ctlPtStr = String.Format(My.Resources.LocalizedStrings.HECRAS_Txt_CenterLine_Value, ctlPt(HECRAS_ExtractData.nEasting), _
+                    ctlPt(HECRAS_ExtractData.nNorthing), ctlPt(HECRAS_ExtractData.nElevation), ctlPt(HECRAS_ExtractData.nStation))
                 WriteLineWithSpaces(l2, ctlPtStr)
                 ctlProgressBar.PerformStep()
 
@@ -500,7 +502,8 @@ Partial Public Class ReportForm_HECRAS
             For ctlItemIndex = 1 To crossSec.CutLines.Count
                 ctlItem = crossSec.CutLines(ctlItemIndex)
                 ' Each cut line point holds two values filled into the resource format.
-                ctlItemStr = String.Format(My.Resources.LocalizedStrings.HECRAS_Txt_CutLine_Value, ctlItem(0), ctlItem(1))
+                ctlItemStr = String.Format(My.Resources.LocalizedStrings.HECRAS_Txt_CutLine_Value, ctlItem(HECRAS_ExtractData.nEasting), _
+                    ctlItem(HECRAS_ExtractData.nNorthing))
                 WriteLineWithSpaces(l2, ctlItemStr)
                 ctlProgressBar.PerformStep()
 
