@@ -266,7 +266,8 @@ Friend Class HECRAS_ExtractData
                         oSection.CutLines.Add(sTempData)
                     Next i
 
-                    ' The centerline point at the sample line's station, between the left and right parts.
+                    ' The centerline point at the sample line's station, between the left and right
+                    ' parts.
                     oStream.SampleLineGroup.Parent.PointLocation(dNewStation, 0, dEasting, dNorthing)
                     Dim sData(1) As String
                     sData(nEasting) = FormatCoordSettings(dEasting)
